@@ -16,8 +16,9 @@ Public Class ProgramRun
     Public ReadOnly Sounds As String = Path.Combine(Path.GetTempPath(), "txtAudioManager-test-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly Original As String = Path.Combine(Sounds, "original")
     Public ReadOnly Ready As String = Path.Combine(Sounds, "ready")
-    ' captions of the message boxes answered, in order
+    ' captions and texts of the message boxes answered, in order
     Public ReadOnly Asked As New List(Of String)
+    Public ReadOnly Messages As New List(Of String)
 
     Private ReadOnly Answers As New Queue(Of Func(Of Form, Boolean))
 
@@ -78,13 +79,19 @@ Public Class ProgramRun
             End Sub)
         UI.SetApartmentState(ApartmentState.STA)
         UI.Start()
-        Assert.True(UI.Join(TimeSpan.FromMinutes(3)), "the program did not answer")
+        Assert.True(UI.Join(TimeSpan.FromSeconds(90)), "the program did not answer")
         If Failure IsNot Nothing Then Throw New Exception(Failure.Message, Failure)
-        Directory.Delete(Sounds, True)
     End Sub
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
-        If Answers.Count = 0 Then Return
+        ' a message box that no answer waits for is noted and closed, so that the test goes on
+        If Answers.Count = 0 Then
+            For Each Box In Application.OpenForms.Cast(Of Form).Where(Function(F) F.GetType().Name = "MessageBoxForm").ToList()
+                Asked.Add(Box.Text)
+                Box.Close()
+            Next
+            Return
+        End If
         For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Dialog.Visible AndAlso Not TypeOf Dialog Is frmHello AndAlso Answers.Peek()(Dialog) Then
                 Answers.Dequeue()
@@ -100,6 +107,7 @@ Public Class ProgramRun
                 Dim Button = AllControls(Dialog).OfType(Of Button).FirstOrDefault(Function(B) B.Text.Replace("&", "") = Caption)
                 If Button Is Nothing Then Return False
                 Asked.Add(Dialog.Text)
+                Messages.Add(CStr(Dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(Dialog)))
                 Button.PerformClick()
                 Return True
             End Function)
@@ -119,7 +127,7 @@ Public Class ProgramRun
     Public Sub PickFile(FileName As String)
         Answers.Enqueue(
             Function(Dialog)
-                Dim NameBox = AllControls(Dialog).OfType(Of ComboBox).FirstOrDefault()
+                Dim NameBox = AllControls(Dialog).OfType(Of ComboBox).FirstOrDefault(Function(B) B.GetType() Is GetType(ComboBox) AndAlso B.Text = "")
                 Dim Open = AllControls(Dialog).OfType(Of Button).FirstOrDefault(Function(B) B.Text.Replace("&", "") = "Open")
                 If NameBox Is Nothing OrElse Open Is Nothing Then Return False
                 NameBox.Text = FileName
