@@ -1227,6 +1227,7 @@ ErrorHandler:
         Dim reader As NAudio.Wave.WaveStream = New NAudio.Wave.WaveFileReader(FileSourceNAudio)
         Dim convertStream As New NAudio.Wave.WaveFormatConversionStream(ChangeFormat, reader)
         NAudio.Wave.WaveFileWriter.CreateWaveFile(FileTarget, convertStream)
+        convertStream.Dispose()
         ' The reader is closed so that tmp1.wav can be deleted further down.
         reader.Close()
 
@@ -1863,7 +1864,8 @@ ErrorHandler:
         Dim r As DataGridViewRow
         For Each r In dgvSoundTable.Rows
 
-            ' Row 0 doubles as "not found" for both Cnt1 and Cnt2.
+            ' Row 0 doubles as "not found" for both Cnt1 and Cnt2; it is a stock row, so never the
+            ' free row.
             If (dgvSoundTable.Rows(r.Index).Cells(2).Value = "----") And (dgvSoundTable.Rows(r.Index).Cells(0).Value <> "fischertechnik") And (Cnt1 = 0) Then
                 Kname1 = dgvSoundTable.Rows(r.Index).Cells(1).Value
                 Cnt1 = r.Index
@@ -1882,7 +1884,7 @@ ErrorHandler:
             ' Example: the first free slot is row 5 and the last assigned row is 8. Row 5 takes
             ' row 8's Id, row 8 takes row 5's, and the sort below moves the assignment up to
             ' position 5.
-            If Cnt2 > Cnt1 Then
+            If Cnt1 > 0 And Cnt2 > Cnt1 Then
                 dgvSoundTable(1, Cnt1).Value = Kname2
                 dgvSoundTable(1, Cnt2).Value = Kname1
             Else

@@ -31,7 +31,7 @@ Public Class frmSetSoundFileName
         Exit Sub
     End Sub
 
-    Private Sub txtSoundFileNameNew_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txtSoundFileNameNew.KeyUp
+    Private Sub txtSoundFileNameNew_TextChanged(sender As Object, e As System.EventArgs) Handles txtSoundFileNameNew.TextChanged
         If (NameLengthOk(txtSoundFileNameNew.Text) = True And NameCharTypeOk(txtSoundFileNameNew.Text) = True) Then
             cmdOK.Enabled = True
         Else
@@ -78,7 +78,7 @@ Public Class frmSetSoundFileName
             If iThisChar = 0 Then
                 'TXT_SOUND_FILE_CHAR string resource doesnt contain the selected char, this char is NOT ghost and visible.
                 CharTypeError = True
-                CharTypeErrorASCII = Asc(Mid(InputName, i, 1))
+                CharTypeErrorASCII = AscW(Mid(InputName, i, 1))
                 ' Setting i to the last index ends the loop after this pass, so only the first
                 ' disallowed character is reported.
                 i = inputnamelength
@@ -90,7 +90,7 @@ Public Class frmSetSoundFileName
         If CharTypeError = True Then
             NameCharTypeOk = False
             lblRule2Info.ForeColor = Color.Red
-            lblRule2Info.Text = LanguagePack.Item(49) & " [ " & Chr(CharTypeErrorASCII) & " ]"
+            lblRule2Info.Text = LanguagePack.Item(49) & " [ " & ChrW(CharTypeErrorASCII) & " ]"
         Else
             NameCharTypeOk = True
             lblRule2Info.ForeColor = Color.Black

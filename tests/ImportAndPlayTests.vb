@@ -91,11 +91,14 @@ Public Class ImportAndPlayTests
                         Rules.Add(Naming.lblRule1Info.Text)
                         ProgramRun.TypeText(Naming.txtSoundFileNameNew, "my_song")
                         Enabled.Add(Naming.cmdOK.Enabled)
+                        ' a paste from the context menu sets the text with no key event
+                        Naming.txtSoundFileNameNew.Text = "my song"
+                        Enabled.Add(Naming.cmdOK.Enabled)
                         Naming.cmdCancel.PerformClick()
                     End Sub)
                 Main.cmdImportSoundFile.PerformClick()
             End Sub)
-        Assert.Equal({True, False, False, True}, Enabled)
+        Assert.Equal({True, False, False, True, False}, Enabled)
         Assert.Equal({"tone", "Character not allowed [   ]", "31/30 characters at most"}, Rules)
         Assert.Empty(Directory.GetFiles(P.Ready))
     End Sub
@@ -144,6 +147,22 @@ Public Class ImportAndPlayTests
             Assert.InRange(Data.Length, 4000, 11025)
             Assert.Equal(Sound(i).Take(Data.Length), Data)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub PlayOnPcKeepsTheSlotNumbersWhenEveryFreeSlotIsTaken()
+        File.WriteAllText(Path.Combine(P.Ready, "usr_tone.wav"), "")
+        Dim Ids As New List(Of String)
+        P.Run(
+            Sub(Main)
+                For Row = 29 To 38
+                    Main.dgvSoundTable.Rows(Row).Cells(2).Value = "usr_tone"
+                Next
+                Main.cmdPlaySoundOnPC.PerformClick()
+                Ids.AddRange(Main.dgvSoundTable.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells(1).Value)))
+            End Sub)
+        Assert.Equal("01_Airplane", Ids(0))
+        Assert.Equal(Enumerable.Range(30, 10).Select(Function(N) CStr(N)), Ids.Skip(29))
     End Sub
 
 End Class
