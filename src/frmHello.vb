@@ -104,7 +104,7 @@ Public Class frmHello
         End If
 
     End Sub
-    Private Sub frmMain_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
+    Private Sub frmHello_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
 
         ' Kept as text because the settings file stores every value as a string.
         APP_WINDOW_WIDTH = "" & Width
@@ -152,8 +152,6 @@ Public Class frmHello
         LoadLanguageItems(cboLanguages.SelectedItem)
 
         LanguageRefesh()
-
-        Dim DetectLanguageChange As Object = True
 
     End Sub
 #End Region
@@ -615,8 +613,8 @@ ErrorHandler:
         Dim resultMsgBox As Object
         Dim MsgBoxText As String
         Dim FileNamesReturn As String
+        Dim SoundIdLeftFileComparison As String
         Dim SoundIdLeftCellComparison As String
-        Dim SoundIDLeftFileComparison As String
         Dim SoundID As String
         Dim SoundName As String
 
@@ -660,10 +658,10 @@ ErrorHandler:
 
                         ' A device file and a row match when their first
                         ' TXT_SOUND_FILE_ID_PREFIX_DIGITS characters are equal.
-                        SoundIdLeftCellComparison = Strings.Left(ftRoboRemote.getFileNamesResult(j), TXT_SOUND_FILE_ID_PREFIX_DIGITS)
-                        SoundIDLeftFileComparison = Strings.Left(dgvSoundTable.Rows(i.Index).Cells(1).Value, TXT_SOUND_FILE_ID_PREFIX_DIGITS)
+                        SoundIdLeftFileComparison = Strings.Left(ftRoboRemote.getFileNamesResult(j), TXT_SOUND_FILE_ID_PREFIX_DIGITS)
+                        SoundIdLeftCellComparison = Strings.Left(dgvSoundTable.Rows(i.Index).Cells(1).Value, TXT_SOUND_FILE_ID_PREFIX_DIGITS)
 
-                        If SoundIdLeftCellComparison = SoundIDLeftFileComparison Then
+                        If SoundIdLeftFileComparison = SoundIdLeftCellComparison Then
 
                             SoundID = ftRoboRemote.getFileNamesResult(j)
                             ' Drops the four characters of ".wav", then the ID digits. With 2 ID
@@ -912,17 +910,17 @@ ErrorHandler:
 
             ' add file names for all rows
 
-            Dim StingGen As String
+            Dim SoundName As String
             Dim FileGen As String
 
             For Each FileGen In My.Computer.FileSystem.GetFiles(APP_PATH_SOUNDS_TXT_READY)
 
-                StingGen = System.IO.Path.GetFileNameWithoutExtension(FileGen)
+                SoundName = System.IO.Path.GetFileNameWithoutExtension(FileGen)
 
                 For Each RowGen As DataGridViewRow In dgvSoundTable.Rows
 
                     CellSet = dgvSoundTable.Rows(RowGen.Index).Cells(2)
-                    CellSet.Items.Add(StingGen)
+                    CellSet.Items.Add(SoundName)
 
                 Next RowGen
 
@@ -1178,9 +1176,9 @@ ErrorHandler:
         Dim Channels As Integer
         Dim SampleRate As Integer
         Dim ByteRate As Integer
-        Dim Adjust As Integer
+        Dim BlockAlign As Integer
         Dim BitsPerSample As Integer
-        Dim FileSizeOriginal As Integer
+        Dim ChunkSizeShortened As Integer
 
 
         ' Process gibt den externen Programmaufruf frei'
@@ -1262,7 +1260,7 @@ ErrorHandler:
         Channels = s1Byte(23) * (256) + s1Byte(22)
         SampleRate = s1Byte(27) * 256 ^ 3 + s1Byte(26) * 256 ^ 2 + s1Byte(25) * 256 + s1Byte(24)
         ByteRate = s1Byte(31) * 256 ^ 3 + s1Byte(30) * 256 ^ 2 + s1Byte(29) * 256 + s1Byte(28)
-        Adjust = s1Byte(33) * (256) + s1Byte(32)
+        BlockAlign = s1Byte(33) * (256) + s1Byte(32)
         BitsPerSample = s1Byte(35) * (256) + s1Byte(34)
 
         ' header shorten by 20 to accept the no longer required header bytes 21 - 40 to be shorter
@@ -1279,13 +1277,13 @@ ErrorHandler:
         headerSavings = Chunk2Size - 16
         ' headerSavings counts the fmt bytes beyond 16. With an 18-byte fmt chunk it is 2, and the
         ' RIFF size drops by 2 to match the shortened file.
-        FileSizeOriginal = ChunkSize - headerSavings
+        ChunkSizeShortened = ChunkSize - headerSavings
         ' Splits the size back into little-endian bytes, e.g. 70000 becomes 112, 17, 1, 0 at
         ' positions 4 to 7.
-        s1Byte(7) = Int(FileSizeOriginal / 256 ^ 3)
-        s1Byte(6) = Int((FileSizeOriginal - s1Byte(7) * 256 ^ 3) / 256 ^ 2)
-        s1Byte(5) = Int((FileSizeOriginal - s1Byte(7) * 256 ^ 3 - s1Byte(6) * 256 ^ 2) / 256)
-        s1Byte(4) = Int(FileSizeOriginal - s1Byte(7) * 256 ^ 3 - s1Byte(6) * 256 ^ 2 - s1Byte(5) * 256)
+        s1Byte(7) = Int(ChunkSizeShortened / 256 ^ 3)
+        s1Byte(6) = Int((ChunkSizeShortened - s1Byte(7) * 256 ^ 3) / 256 ^ 2)
+        s1Byte(5) = Int((ChunkSizeShortened - s1Byte(7) * 256 ^ 3 - s1Byte(6) * 256 ^ 2) / 256)
+        s1Byte(4) = Int(ChunkSizeShortened - s1Byte(7) * 256 ^ 3 - s1Byte(6) * 256 ^ 2 - s1Byte(5) * 256)
 
         Dim WriteFile As New FileStream(FileTarget, FileMode.Create)
         ' Bytes 0 to 35 are written unchanged. The copy then continues at 20 + Chunk2Size, the
@@ -1681,30 +1679,30 @@ ErrorHandler:
     ''' </summary>
     Private Sub LoadStandardSoundDef()
 
-        Dim s As String
+        Dim LineRead As String
         Dim RowNumber As Integer
-        Dim d As String
-        Dim t As String
+        Dim SoundId As String
+        Dim SoundType As String
 
         Dim reader As New StreamReader(Application.StartupPath & "\txtAudioManager.Sounds.par")
 
         Using (reader)
 
-            s = reader.ReadLine()
-            s = reader.ReadLine()
+            LineRead = reader.ReadLine()
+            LineRead = reader.ReadLine()
             Do
-                s = reader.ReadLine
-                If Len(s) > 0 Then
+                LineRead = reader.ReadLine
+                If Len(LineRead) > 0 Then
 
-                    t = Strings.Left(s, 15)
-                    t = Replace(t, " ", "")
-                    d = Strings.Right(s, Len(s) - 15)
+                    SoundType = Strings.Left(LineRead, 15)
+                    SoundType = Replace(SoundType, " ", "")
+                    SoundId = Strings.Right(LineRead, Len(LineRead) - 15)
                     RowNumber = dgvSoundTable.Rows.Add
-                    dgvSoundTable.Rows(RowNumber).Cells("ColumnType").Value = t
-                    dgvSoundTable.Rows(RowNumber).Cells("ColumnId").Value = d
+                    dgvSoundTable.Rows(RowNumber).Cells("ColumnType").Value = SoundType
+                    dgvSoundTable.Rows(RowNumber).Cells("ColumnId").Value = SoundId
 
                 End If
-            Loop Until Len(s) = 0
+            Loop Until Len(LineRead) = 0
 
         End Using
 
@@ -1733,7 +1731,7 @@ ErrorHandler:
         ' Check whether all paths are defined and confirmed
         '-----------------------------------------------------------------'
         Dim ValuePath As Boolean
-        Dim MsgBoxText As Integer
+        Dim resultMsgBox As Integer
 
         ' If either folder is missing, both fields turn red and the parameter panel is opened so
         ' that both can be picked again.
@@ -1748,7 +1746,7 @@ ErrorHandler:
             Application.DoEvents()
 
             ValuePath = False
-            MsgBoxText = MsgBox(LanguagePack.Item(59), MsgBoxStyle.Exclamation, LanguagePack.Item(58))
+            resultMsgBox = MsgBox(LanguagePack.Item(59), MsgBoxStyle.Exclamation, LanguagePack.Item(58))
         Else
             txtPathSoundsFtOriginal.BackColor = Color.Empty
             txtPathSoundsFtReady.BackColor = Color.Empty
@@ -1769,17 +1767,17 @@ ErrorHandler:
         ' later individual restore
         '-----------------------------------------------------------------'
         Dim MsgBoxText As String
-        Dim valuePrompt As String
-        Dim Cnt1, CntMax As Double
-        Dim value1File As String
+        Dim ReadyFileName As String
+        Dim Cnt1 As Double
+        Dim ReturnText As String
 
         MsgBoxText = LanguagePack.Item(53) & " " & TXT_REMOTE_IP & " (" & TXT_REMOTE_HOST_NAME & ") " & LanguagePack.Item(54)
         MsgBoxText = MsgBoxText & vbNewLine & vbNewLine
         MsgBoxText = MsgBoxText & LanguagePack.Item(55)
 
-        value1File = CStr(MsgBox(MsgBoxText, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, LanguagePack.Item(52)))
+        ReturnText = CStr(MsgBox(MsgBoxText, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, LanguagePack.Item(52)))
 
-        If value1File = vbYes Then
+        If ReturnText = vbYes Then
             Me.Cursor = Cursors.WaitCursor
             ToolStripStatusLabel1.Text = ""
             ToolStripProgressBar1.Visible = True
@@ -1790,7 +1788,7 @@ ErrorHandler:
 
             ' this is the point to request all sounds missing in original location
 
-            value1File = getFileNames(TXT_REMOTE_IP, TXT_PATH_SOUNDS, "ROBOPro", "ROBOPro")
+            ReturnText = getFileNames(TXT_REMOTE_IP, TXT_PATH_SOUNDS, "ROBOPro", "ROBOPro")
             ToolStripProgressBar1.Maximum = Val(getFileNamesResult(0))
             For Cnt1 = 1 To Val(getFileNamesResult(0))
 
@@ -1806,13 +1804,13 @@ ErrorHandler:
                     End If
                 End If
 
-                valuePrompt = getFileNamesResult(Cnt1)
+                ReadyFileName = getFileNamesResult(Cnt1)
                 ' With 2 ID digits "07xy.wav" is stored as "xy.wav", the name cmdUpdateTXT later
                 ' uploads back as "07" & "xy" & ".wav".
-                valuePrompt = Strings.Right(valuePrompt, Len(valuePrompt) - Val(TXT_SOUND_FILE_ID_PREFIX_DIGITS))
-                If My.Computer.FileSystem.FileExists(APP_PATH_SOUNDS_TXT_READY & "\" & valuePrompt) = False Then
+                ReadyFileName = Strings.Right(ReadyFileName, Len(ReadyFileName) - Val(TXT_SOUND_FILE_ID_PREFIX_DIGITS))
+                If My.Computer.FileSystem.FileExists(APP_PATH_SOUNDS_TXT_READY & "\" & ReadyFileName) = False Then
                     If InStr(getFileNamesResult(Cnt1), TXT_SOUND_FILE_PREFIX) <> 0 Then
-                        transferFile(1, TXT_REMOTE_IP, TXT_PATH_SOUNDS & "/" & getFileNamesResult(Cnt1), APP_PATH_SOUNDS_TXT_READY & "\" & valuePrompt, "ROBOPro", "ROBOPro", 1)
+                        transferFile(1, TXT_REMOTE_IP, TXT_PATH_SOUNDS & "/" & getFileNamesResult(Cnt1), APP_PATH_SOUNDS_TXT_READY & "\" & ReadyFileName, "ROBOPro", "ROBOPro", 1)
                     End If
                 End If
 
@@ -1846,16 +1844,16 @@ ErrorHandler:
         '-----------------------------------------------------------------'
         ' Locate free ceiling for another sound to be inserted
         '-----------------------------------------------------------------'
-        Dim Cnt1 As Integer
-        Dim Cnt2 As Integer
-        Dim Kname1 As String
-        Dim Kname2 As String
+        Dim FreeRow As Integer
+        Dim AssignedRow As Integer
+        Dim FreeId As String
+        Dim AssignedId As String
 
         TidyUpSoundTableReady = False
-        Cnt1 = 0
-        Cnt2 = 0
-        Kname1 = ""
-        Kname2 = ""
+        FreeRow = 0
+        AssignedRow = 0
+        FreeId = ""
+        AssignedId = ""
 
         ' Sorting by Id puts rows in slot order, so "first free" and "last assigned" mean the
         ' lowest and the highest slot.
@@ -1864,29 +1862,29 @@ ErrorHandler:
         Dim r As DataGridViewRow
         For Each r In dgvSoundTable.Rows
 
-            ' Row 0 doubles as "not found" for both Cnt1 and Cnt2; it is a stock row, so never the
-            ' free row.
-            If (dgvSoundTable.Rows(r.Index).Cells(2).Value = "----") And (dgvSoundTable.Rows(r.Index).Cells(0).Value <> "fischertechnik") And (Cnt1 = 0) Then
-                Kname1 = dgvSoundTable.Rows(r.Index).Cells(1).Value
-                Cnt1 = r.Index
+            ' Row 0 doubles as "not found" for both FreeRow and AssignedRow; it is a stock row, so
+            ' never the free row.
+            If (dgvSoundTable.Rows(r.Index).Cells(2).Value = "----") And (dgvSoundTable.Rows(r.Index).Cells(0).Value <> "fischertechnik") And (FreeRow = 0) Then
+                FreeId = dgvSoundTable.Rows(r.Index).Cells(1).Value
+                FreeRow = r.Index
             End If
 
             If dgvSoundTable.Rows(r.Index).Cells(2).Value <> "----" Then
-                Kname2 = dgvSoundTable.Rows(r.Index).Cells(1).Value
-                Cnt2 = r.Index
+                AssignedId = dgvSoundTable.Rows(r.Index).Cells(1).Value
+                AssignedRow = r.Index
             End If
 
         Next
 
-        If Cnt2 = 0 Then
+        If AssignedRow = 0 Then
             TidyUpSoundTableReady = True
         Else
             ' Example: the first free slot is row 5 and the last assigned row is 8. Row 5 takes
             ' row 8's Id, row 8 takes row 5's, and the sort below moves the assignment up to
             ' position 5.
-            If Cnt1 > 0 And Cnt2 > Cnt1 Then
-                dgvSoundTable(1, Cnt1).Value = Kname2
-                dgvSoundTable(1, Cnt2).Value = Kname1
+            If FreeRow > 0 And AssignedRow > FreeRow Then
+                dgvSoundTable(1, FreeRow).Value = AssignedId
+                dgvSoundTable(1, AssignedRow).Value = FreeId
             Else
                 TidyUpSoundTableReady = True
             End If
