@@ -65,7 +65,7 @@ Public Class frmSetSoundFileName
     ''' An empty name skips the loop and passes this rule, as it also passes the length rule.
     ''' </summary>
     Private Function NameCharTypeOk(ByVal InputName As String) As Boolean
-        Dim i As Integer, ThisChar As String, iThisChar As Integer, CharTypeError As Boolean
+        Dim i As Integer, iThisChar As Integer, CharTypeError As Boolean
         Dim inputnamelength As Integer, CharTypeErrorASCII As Integer
 
         inputnamelength = Len(InputName)
