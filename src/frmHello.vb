@@ -575,8 +575,7 @@ ErrorHandler:
 
         resultMsgBox = MsgBox(MsgBoxText, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, LanguagePack.Item(44))
 
-        ' MsgBox returns 1 for OK.
-        If resultMsgBox = 1 Then
+        If resultMsgBox = MsgBoxResult.Ok Then
 
             APP_LAST_SOURCE_SOUND_TABLE_HOST_NAME = "STANDARD"
             APP_LAST_SOURCE_SOUND_TABLE_IP = "STANDARD"
@@ -625,7 +624,7 @@ ErrorHandler:
         If TXT_REMOTE_HOST_NAME <> "OFFLINE" Then
             MsgBoxText = LanguagePack.Item(45)
             resultMsgBox = MsgBox(MsgBoxText, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, LanguagePack.Item(44))
-            If resultMsgBox = 1 Then
+            If resultMsgBox = MsgBoxResult.Ok Then
 
                 ' Remembered for the table label that LanguageRefesh builds.
                 APP_LAST_SOURCE_SOUND_TABLE_HOST_NAME = TXT_REMOTE_HOST_NAME
