@@ -140,7 +140,6 @@ Public Class ProgramRun
         Box.Text = ""
         For Each C In Text
             Box.Text &= C
-            GetType(Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Box, {New KeyEventArgs(Keys.A)})
         Next
     End Sub
 
